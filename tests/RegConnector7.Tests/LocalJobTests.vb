@@ -2,24 +2,13 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' The local jobs of RegConnector7.Connect, used as a host program uses it: through its methods
-''' and its events.
+''' The jobs of Connect that need no web service: the trial passkey file and the keys.
 ''' </summary>
-Public Class PassKeyTests
+Public Class LocalJobTests
+    Inherits Host
     Implements IDisposable
-    Private WithEvents oConnect As New RegConnector7.Connect()
-    Private Verified As New List(Of Boolean)
-    Private Errors As New List(Of Integer)
     Private ReadOnly FileName As String = Path.GetTempFileName()
     Private Const Key As String = "Passkey1"
-
-    Private Sub Connect_OnVerifyPassKey(ByVal Result As Boolean) Handles oConnect.OnVerifyPassKey
-        Verified.Add(Result)
-    End Sub
-
-    Private Sub Connect_OnError(ByVal Number As Integer, ByVal Message As String) Handles oConnect.OnError
-        Errors.Add(Number)
-    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.Delete(FileName)
@@ -29,31 +18,29 @@ Public Class PassKeyTests
     Public Sub ReadPassKeyFileGivesTheDayItWasCreated()
         Assert.True(oConnect.CreatePassKeyFile(FileName, Key))
         Assert.Equal(Today, oConnect.ReadPassKeyFile(FileName, Key))
-        Assert.Empty(Errors)
+        Assert.Empty(Raised)
     End Sub
 
     <Fact>
     Public Sub IsRegisteredByPassKeyVerifiesAFreshFile()
         oConnect.CreatePassKeyFile(FileName, Key)
         oConnect.IsRegisteredByPassKey(FileName, Key, 30)
-        Assert.Equal({True}, Verified)
-        Assert.Empty(Errors)
+        Assert.Equal({"OnVerifyPassKey True"}, Raised)
     End Sub
 
     <Fact>
     Public Sub IsRegisteredByPassKeyRefusesAMissingFile()
         File.Delete(FileName)
         oConnect.IsRegisteredByPassKey(FileName, Key, 30)
-        Assert.Equal({False}, Verified)
-        Assert.Empty(Errors)
+        Assert.Equal({"OnVerifyPassKey False"}, Raised)
     End Sub
 
     <Fact>
     Public Sub IsRegisteredByPassKeyRefusesAnotherKey()
         oConnect.CreatePassKeyFile(FileName, Key)
         oConnect.IsRegisteredByPassKey(FileName, "OtherKey", 30)
-        Assert.Equal({False}, Verified)
-        Assert.Contains(9998002, Errors)
+        Assert.Contains("OnError 9998002", Raised)
+        Assert.Equal("OnVerifyPassKey False", Raised.Last())
     End Sub
 
     <Fact>
@@ -61,6 +48,15 @@ Public Class PassKeyTests
         Assert.Equal("900150983cd24fb0d6963f7d28e17f72", oConnect.GetMD5Hash("abc"))
         Assert.Equal(oConnect.GetMD5Hash("some info"), oConnect.GetSoftwareKey("some info"))
         Assert.Equal(Environment.MachineName, oConnect.GetComputerName())
-        Assert.Empty(Errors)
+        Assert.Empty(Raised)
+    End Sub
+
+    '' Reads the processor and motherboard through System.Management: the WMI stand-in away from Windows
+    <Fact>
+    Public Sub GetComputerKeyIsAStableMD5()
+        Dim CKey As String = oConnect.GetComputerKey("")
+        Assert.Matches("^[0-9a-f]{32}$", CKey)
+        Assert.Equal(CKey, oConnect.GetComputerKey(""))
+        Assert.Empty(Raised)
     End Sub
 End Class
